@@ -44,7 +44,8 @@ Public Class SettingsApp
     <STAThread()> _
     Shared Sub Main()
         Dim SApp As New SettingsApp
-        Application.Run(SApp)
+        ' A second copy closes, and so disposes, itself in the constructor.
+        If Not SApp.IsDisposed Then Application.Run(SApp)
 
     End Sub
 
@@ -129,7 +130,8 @@ Jump:
 
     ''' <summary>
     ''' Each page is opened with ShowDialog from inside the previous page's event, so every step
-    ''' nests one level deeper on the wizard thread's stack.
+    ''' nests one level deeper on the wizard thread's stack. A page that hands over to the next is
+    ''' only closed: under Mono, disposing it while its dialog runs ends the next page's dialog too.
     ''' </summary>
     Private Sub NavigateWiz(ByVal sender As Form, ByVal res As WizRes, ByVal opts As Settings)
         Static usedef As Boolean = False
@@ -147,7 +149,6 @@ Jump:
                     ' stay in place.
                     Me.confirmfrm.Location = sender.Location
                     Me.startfrm.Close()
-                    Me.startfrm.Dispose()
 
                     Me.confirmfrm.ShowDialog()
                 Else
@@ -160,7 +161,6 @@ Jump:
                     Me.custfrm.Location = sender.Location
 
                     Me.startfrm.Close()
-                    Me.startfrm.Dispose()
 
                     custfrm.ShowDialog()
 
@@ -199,7 +199,6 @@ Jump:
 
                     Me.startfrm.Location = sender.Location
                     Me.confirmfrm.Close()
-                    Me.confirmfrm.Dispose()
 
                     Me.startfrm.ShowDialog()
                 Else
@@ -208,7 +207,6 @@ Jump:
 
                     Me.custfrm.Location = sender.Location
                     Me.confirmfrm.Close()
-                    Me.confirmfrm.Dispose()
 
                     Me.custfrm.ShowDialog()
                 End If
@@ -232,7 +230,6 @@ Jump:
 
                 Me.confirmfrm.Location = sender.Location
                 Me.custfrm.Close()
-                Me.custfrm.Dispose()
 
                 confirmfrm.ShowDialog()
 
@@ -243,7 +240,6 @@ Jump:
 
                 Me.startfrm.Location = sender.Location
                 Me.custfrm.Close()
-                Me.custfrm.Dispose()
 
                 startfrm.ShowDialog()
 

@@ -59,7 +59,7 @@ Public Class confirm
             Else
                 optstext &= nm & nm & "NONE" & vbCrLf
             End If
-            optstext &= "Clear temp directories: " & ttmps & vbCrLf & nm & "Protected cookies" & vbCrLf
+            optstext &= "Clear temp directories: " & ttmps & vbCrLf & nm & "Protected temp directories" & vbCrLf
 
             If config.ProtectedTempDirectories.Length > 0 Then
                 For i As Integer = 0 To config.ProtectedTempDirectories.Length - 1
@@ -75,7 +75,7 @@ Public Class confirm
             optstext &= "Prompt: " & YNString(True) & vbCrLf
             optstext &= "Delete cookies: " & YNString(True) & vbCrLf & nm & "Protected cookies" & vbCrLf
             optstext &= nm & nm & "NONE" & vbCrLf
-            optstext &= "Clear temp directories: " & YNString(True) & vbCrLf & nm & "Protected cookies" & vbCrLf
+            optstext &= "Clear temp directories: " & YNString(True) & vbCrLf & nm & "Protected temp directories" & vbCrLf
             optstext &= nm & nm & "NONE" & vbCrLf
             optstext &= "Empty recycle bin: " & YNString(True) & vbCrLf
             optstext &= "Defragment drives: " & dfg & vbCrLf

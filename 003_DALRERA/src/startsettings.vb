@@ -53,6 +53,7 @@ Partial Public Class startsettings
 
     Private Sub btncancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btncancel.Click
         Me.DialogResult = DialogResult.Cancel
+        RaiseEvent NavigateWiz(Me, WizRes.QUIT_WIZ, config)
         Me.Close()
     End Sub
 

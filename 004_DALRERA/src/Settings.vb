@@ -180,7 +180,8 @@ End Class
         Catch ex As IOException
             If Not fstream Is Nothing Then fstream.Close()
             Throw ex
-        Catch ex As Runtime.Serialization.SerializationException
+        Catch ex As Exception When TypeOf ex Is Runtime.Serialization.SerializationException OrElse TypeOf ex Is Xml.XmlException
+            ' Mono's SoapFormatter reports a file that is not XML, an empty one too, as XmlException.
             If Not fstream Is Nothing Then fstream.Close()
             ExtractFromSOAP = New Settings
             ExtractFromSOAP.SerializeSource = path
