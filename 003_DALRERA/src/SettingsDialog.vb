@@ -87,7 +87,7 @@ Partial Public Class SettingsDialog
                 ' saved, and a Nothing entry stays Nothing.
                 GetProtectedTempPathes = New String(config.ProtectedTempDirectories.Length) {}
                 For i = 0 To config.ProtectedTempDirectories.Length - 1
-                    If Not config.ProtectedTempDirectories(i) Is Nothing Then GetProtectedTempPathes(i) = config.ProtectedTempDirectories(i).FullName
+                    If Not config.ProtectedTempDirectories(i) Is Nothing Then GetProtectedTempPathes.SetValue(config.ProtectedTempDirectories(i).FullName, i)
                 Next i
             End If
         End If
@@ -100,7 +100,7 @@ Partial Public Class SettingsDialog
                 Dim i As Integer
                 GetProtectedCookies = New CookieInfo(config.ProtectedCookieSources.Length - 1) {}
                 For i = 0 To config.ProtectedCookieSources.Length - 1
-                    GetProtectedCookies(i) = config.ProtectedCookieSources(i)
+                    GetProtectedCookies.SetValue(config.ProtectedCookieSources(i), i)
                 Next i
             End If
         End If

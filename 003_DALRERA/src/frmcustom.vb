@@ -252,7 +252,7 @@ Partial Public Class frmcustom
             ReDim GetProtectedTempPathes(config.ProtectedTempDirectories.Length)
             For i As Integer = 0 To config.ProtectedTempDirectories.Length - 1
                 If Not config.ProtectedTempDirectories(i) Is Nothing Then
-                    GetProtectedTempPathes(i) = config.ProtectedTempDirectories(i).FullName
+                    GetProtectedTempPathes.SetValue(config.ProtectedTempDirectories(i).FullName, i)
                 End If
             Next
         End If
@@ -265,7 +265,7 @@ Partial Public Class frmcustom
         If Not config.ProtectedCookieSources Is Nothing AndAlso config.ProtectedCookieSources.Length > 0 Then
             ReDim GetProtectedCookies(config.ProtectedCookieSources.Length - 1)
             For i As Integer = 0 To config.ProtectedCookieSources.Length - 1
-                GetProtectedCookies(i) = config.ProtectedCookieSources(i)
+                GetProtectedCookies.SetValue(config.ProtectedCookieSources(i), i)
             Next
         End If
         If GetProtectedCookies Is Nothing Then ReDim GetProtectedCookies(-1)
