@@ -1,13 +1,18 @@
 #!/bin/bash
-# Installs what is missing (Mono, its Windows Forms, Xvfb), then builds both programs into bin/,
-# each with a launcher: a copy of the Mono runtime under the program's name, so that the process
-# carries that name as it does on Windows (both programs look for each other by process name).
+# Installs what is missing (Mono, its Windows Forms, Xvfb), then builds both programs and the
+# stand-ins for Windows into bin/ (README, "Stand-ins for Windows").
 set -e
 cd "$(dirname "$0")"
-pkgs="mono-devel libmono-system-windows-forms4.0-cil libmono-system-runtime-serialization-formatters-soap4.0-cil xvfb xauth"
+pkgs="mono-devel libmono-system-windows-forms4.0-cil libmono-system-runtime-serialization-formatters-soap4.0-cil xvfb xauth gcc"
 if ! dpkg -s $pkgs >/dev/null 2>&1; then
     apt-get update -qq
     DEBIAN_FRONTEND=noninteractive apt-get install -y -qq --no-install-recommends $pkgs >/dev/null
 fi
-dotnet build 003_DALRERA/src/DALRERA.vbproj -c Release -o bin -nologo -v q
+dotnet build 005_DALRERA/src/OptiShutdown.csproj -c Release -o bin -nologo -v q
+dotnet build stubs/System.Management -c Release -o bin/stubs -nologo -v q
+gcc -shared -fPIC -O2 -o bin/libwinapi.so stubs/winapi.c
+# Launchers: the Mono runtime under each program's name, so that the process carries that name.
 cp -f /usr/bin/mono-sgen "bin/OptiShutdown Settings"
+cp -f /usr/bin/mono-sgen bin/OptiShutdown
+# The main program starts StartupPath + "\OptiShutdown Settings.exe": a file of that name beside bin/.
+ln -sfn "$PWD/bin/OptiShutdown Settings.exe" 'bin\OptiShutdown Settings.exe'

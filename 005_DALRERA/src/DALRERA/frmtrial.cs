@@ -116,6 +116,107 @@ namespace DALRERA
 		}
 		
 
+		#region Windows Form Designer generated code
+		/// <summary>
+		/// Required method for Designer support - do not modify
+		/// the contents of this method with the code editor.
+		/// </summary>
+		private void InitializeComponent()
+		{
+			this.panel1 = new System.Windows.Forms.Panel();
+			this.pictureBox1 = new System.Windows.Forms.PictureBox();
+			this.lblactive = new System.Windows.Forms.Label();
+			this.lblinactive = new System.Windows.Forms.Label();
+			this.lbldays = new System.Windows.Forms.Label();
+			this.btn1 = new System.Windows.Forms.Button();
+			this.btn3 = new System.Windows.Forms.Button();
+			this.btncancel = new System.Windows.Forms.Button();
+			this.panel1.SuspendLayout();
+			this.SuspendLayout();
+			// 
+			// panel1
+			// 
+			this.panel1.BackColor = System.Drawing.Color.FromArgb(((System.Byte)(24)), ((System.Byte)(71)), ((System.Byte)(144)));
+			this.panel1.Controls.AddRange(new System.Windows.Forms.Control[] { this.lbldays, this.lblinactive, this.lblactive, this.pictureBox1 });
+			this.panel1.Dock = System.Windows.Forms.DockStyle.Top;
+			this.panel1.Name = "panel1";
+			this.panel1.Size = new System.Drawing.Size(360, 112);
+			this.panel1.Paint += new System.Windows.Forms.PaintEventHandler(this.panel1_Paint);
+			// 
+			// pictureBox1
+			// 
+			this.pictureBox1.Dock = System.Windows.Forms.DockStyle.Left;
+			this.pictureBox1.Name = "pictureBox1";
+			this.pictureBox1.Size = new System.Drawing.Size(8, 112);
+			// 
+			// lblactive
+			// 
+			this.lblactive.Font = new System.Drawing.Font("Tahoma", 11.25F, System.Drawing.FontStyle.Bold);
+			this.lblactive.ForeColor = System.Drawing.SystemColors.ControlLightLight;
+			this.lblactive.Name = "lblactive";
+			this.lblactive.Size = new System.Drawing.Size(352, 64);
+			this.lblactive.Text = "This is an evaluation copy of OptiShutdown. Purchase it, or register the key you bought.";
+			this.lblactive.TextAlign = System.Drawing.ContentAlignment.MiddleCenter;
+			// 
+			// lblinactive
+			// 
+			this.lblinactive.Font = new System.Drawing.Font("Tahoma", 11.25F, System.Drawing.FontStyle.Bold);
+			this.lblinactive.ForeColor = System.Drawing.Color.Yellow;
+			this.lblinactive.Name = "lblinactive";
+			this.lblinactive.Size = new System.Drawing.Size(352, 64);
+			this.lblinactive.Text = "The evaluation period of OptiShutdown has ended. Purchase it to go on using it.";
+			this.lblinactive.TextAlign = System.Drawing.ContentAlignment.MiddleCenter;
+			// 
+			// lbldays
+			// 
+			this.lbldays.Dock = System.Windows.Forms.DockStyle.Bottom;
+			this.lbldays.Font = new System.Drawing.Font("Tahoma", 9.75F, System.Drawing.FontStyle.Bold);
+			this.lbldays.ForeColor = System.Drawing.Color.Yellow;
+			this.lbldays.Name = "lbldays";
+			this.lbldays.Size = new System.Drawing.Size(352, 32);
+			this.lbldays.TextAlign = System.Drawing.ContentAlignment.MiddleCenter;
+			// 
+			// btn1
+			// 
+			this.btn1.Location = new System.Drawing.Point(20, 124);
+			this.btn1.Name = "btn1";
+			this.btn1.Size = new System.Drawing.Size(100, 28);
+			this.btn1.TabIndex = 0;
+			this.btn1.Text = "Purchase";
+			this.btn1.Click += new System.EventHandler(this.btn1_Click);
+			// 
+			// btn3
+			// 
+			this.btn3.Location = new System.Drawing.Point(130, 124);
+			this.btn3.Name = "btn3";
+			this.btn3.Size = new System.Drawing.Size(100, 28);
+			this.btn3.TabIndex = 1;
+			this.btn3.Text = "Register";
+			this.btn3.Click += new System.EventHandler(this.btnregapp_Click);
+			// 
+			// btncancel
+			// 
+			this.btncancel.Location = new System.Drawing.Point(240, 124);
+			this.btncancel.Name = "btncancel";
+			this.btncancel.Size = new System.Drawing.Size(100, 28);
+			this.btncancel.TabIndex = 2;
+			this.btncancel.Text = "Continue";
+			this.btncancel.Click += new System.EventHandler(this.btncancel_Click);
+			// 
+			// frmtrial
+			// 
+			this.ClientSize = new System.Drawing.Size(360, 164);
+			this.Controls.AddRange(new System.Windows.Forms.Control[] { this.btncancel, this.btn3, this.btn1, this.panel1 });
+			this.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog;
+			this.Name = "frmtrial";
+			this.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen;
+			this.Text = "OptiShutdown Evaluation";
+			this.Load += new System.EventHandler(this.frmtrial_Load);
+			this.panel1.ResumeLayout(false);
+			this.ResumeLayout(false);
+		}
+		#endregion
+
 		/// <summary>
 		/// Same effect as btncancel_Click.
 		/// </summary>

@@ -166,6 +166,84 @@ namespace OptiShutdown
 			base.Dispose( disposing );
 		}
 
+		#region Windows Form Designer generated code
+		/// <summary>
+		/// Required method for Designer support - do not modify
+		/// the contents of this method with the code editor.
+		/// </summary>
+		private void InitializeComponent()
+		{
+			this.panel1 = new System.Windows.Forms.Panel();
+			this.pictureBox1 = new System.Windows.Forms.PictureBox();
+			this.label1 = new System.Windows.Forms.Label();
+			this.lsttasks = new System.Windows.Forms.ListBox();
+			this.lblstat = new System.Windows.Forms.Label();
+			this.btnquit = new System.Windows.Forms.Button();
+			this.panel1.SuspendLayout();
+			this.SuspendLayout();
+			// 
+			// panel1
+			// 
+			this.panel1.BackColor = System.Drawing.Color.FromArgb(((System.Byte)(24)), ((System.Byte)(71)), ((System.Byte)(144)));
+			this.panel1.Controls.AddRange(new System.Windows.Forms.Control[] { this.label1, this.pictureBox1 });
+			this.panel1.Dock = System.Windows.Forms.DockStyle.Top;
+			this.panel1.Name = "panel1";
+			this.panel1.Size = new System.Drawing.Size(400, 48);
+			// 
+			// pictureBox1
+			// 
+			this.pictureBox1.Location = new System.Drawing.Point(8, 8);
+			this.pictureBox1.Name = "pictureBox1";
+			this.pictureBox1.Size = new System.Drawing.Size(32, 32);
+			// 
+			// label1
+			// 
+			this.label1.Font = new System.Drawing.Font("Tahoma", 11.25F, System.Drawing.FontStyle.Bold);
+			this.label1.ForeColor = System.Drawing.SystemColors.ControlLightLight;
+			this.label1.Location = new System.Drawing.Point(48, 12);
+			this.label1.Name = "label1";
+			this.label1.Size = new System.Drawing.Size(344, 24);
+			this.label1.Text = "Cleaning up before shutdown";
+			// 
+			// lsttasks
+			// 
+			this.lsttasks.HorizontalScrollbar = true;
+			this.lsttasks.Location = new System.Drawing.Point(8, 56);
+			this.lsttasks.Name = "lsttasks";
+			this.lsttasks.Size = new System.Drawing.Size(384, 212);
+			this.lsttasks.TabIndex = 0;
+			// 
+			// lblstat
+			// 
+			this.lblstat.Location = new System.Drawing.Point(8, 276);
+			this.lblstat.Name = "lblstat";
+			this.lblstat.Size = new System.Drawing.Size(296, 28);
+			this.lblstat.TextAlign = System.Drawing.ContentAlignment.MiddleLeft;
+			// 
+			// btnquit
+			// 
+			this.btnquit.Location = new System.Drawing.Point(312, 278);
+			this.btnquit.Name = "btnquit";
+			this.btnquit.Size = new System.Drawing.Size(80, 24);
+			this.btnquit.TabIndex = 1;
+			this.btnquit.Text = "Quit";
+			this.btnquit.Click += new System.EventHandler(this.btnquit_Click);
+			// 
+			// frmmain
+			// 
+			this.ClientSize = new System.Drawing.Size(400, 312);
+			this.Controls.AddRange(new System.Windows.Forms.Control[] { this.btnquit, this.lblstat, this.lsttasks, this.panel1 });
+			this.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedSingle;
+			this.MaximizeBox = false;
+			this.Name = "frmmain";
+			this.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen;
+			this.Text = "OptiShutdown";
+			this.Load += new System.EventHandler(this.LoadForm);
+			this.panel1.ResumeLayout(false);
+			this.ResumeLayout(false);
+		}
+		#endregion
+
 		[MTAThread()]
 		public static void Main( ) 
 		{
@@ -383,7 +461,7 @@ namespace OptiShutdown
 			{
 				lblstat.Text = "Gathering up files to be deleted (Step 1 of 7)";
 				InitializeFileData();
-				lsttasks.SelectedIndex = lsttasks.Items.Add("Loading Pre-Clean Analasys...");
+				AddTask("Loading Pre-Clean Analasys...");
 				lsttasks.Refresh();
 				System.Windows.Forms.Application.DoEvents();
 
@@ -429,9 +507,9 @@ namespace OptiShutdown
 		{
 			if(options.Defragment)
 			{
-				lsttasks.SelectedIndex = lsttasks.Items.Add(@"Defragmenting your computer.");
-				lsttasks.SelectedIndex = lsttasks.Items.Add(@"This may take a while.");
-				lsttasks.SelectedIndex = lsttasks.Items.Add(@"Please be patient...");
+				AddTask(@"Defragmenting your computer.");
+				AddTask(@"This may take a while.");
+				AddTask(@"Please be patient...");
 				//defragment
 				int idx;
 				//get each logical drive
@@ -456,7 +534,7 @@ namespace OptiShutdown
 						info.CreateNoWindow = true;
 						info.WindowStyle = System.Diagnostics.ProcessWindowStyle.Hidden;
 						defragproc.StartInfo = info;
-						lsttasks.SelectedIndex = lsttasks.Items.Add(drives[idx]);
+						AddTask(drives[idx]);
 						defragproc.Start();
 						defragproc.WaitForExit();
 					}
@@ -480,7 +558,7 @@ namespace OptiShutdown
 							info.CreateNoWindow = true;
 							info.WindowStyle = System.Diagnostics.ProcessWindowStyle.Hidden;
 							defragproc.StartInfo = info;
-							lsttasks.SelectedIndex = lsttasks.Items.Add(@"All Physical Drives Are Being Defragmented");
+							AddTask(@"All Physical Drives Are Being Defragmented");
 							defragproc.Start();
 							defragproc.WaitForExit();
 						}
@@ -495,7 +573,7 @@ namespace OptiShutdown
 								info.CreateNoWindow = true;
 								info.WindowStyle = System.Diagnostics.ProcessWindowStyle.Hidden;
 								defragproc.StartInfo = info;
-								lsttasks.SelectedIndex = lsttasks.Items.Add(drives[idx]);
+								AddTask(drives[idx]);
 								defragproc.Start();
 								defragproc.WaitForExit();
 							}
@@ -602,7 +680,7 @@ namespace OptiShutdown
 							if(!IsProtectedDirectory(((FileInfo)tempfiles[idx]).Directory))
 							{
 								((FileInfo)tempfiles[idx]).Delete();
-								lsttasks.SelectedIndex = lsttasks.Items.Add("DELETED: " + bname);
+								AddTask("DELETED: " + bname);
 								lsttasks.Refresh();
 								success.WriteLine(bname);
 							}
@@ -639,7 +717,7 @@ namespace OptiShutdown
 							if(!IsProtectedCookie((FileInfo)cookies[idx]))
 							{
 								((FileInfo)cookies[idx]).Delete();
-								lsttasks.SelectedIndex = lsttasks.Items.Add("DELETED: " + bname);
+								AddTask("DELETED: " + bname);
 								lsttasks.Refresh();
 								success.WriteLine(bname);
 							}
@@ -672,7 +750,7 @@ namespace OptiShutdown
 				RecycleBin bin = new RecycleBin();
 				// The count is read before emptying, so the message shows how many files were
 				// there.
-				lsttasks.SelectedIndex = lsttasks.Items.Add("Emptying " + bin.TotalNumberOfFiles.ToString() + " files from the recycle bin.");
+				AddTask("Emptying " + bin.TotalNumberOfFiles.ToString() + " files from the recycle bin.");
 				lsttasks.Refresh();
 				bin.EmptyRecycleBin(this.Handle);
 			}
@@ -681,9 +759,9 @@ namespace OptiShutdown
 
 		private void InitializeFileData()
 		{
-			lsttasks.SelectedIndex = lsttasks.Items.Add("Gathering Required Information-----");
+			AddTask("Gathering Required Information-----");
 			//get root sub directories	  
-			lsttasks.SelectedIndex = lsttasks.Items.Add("Locating Directories To Clear");
+			AddTask("Locating Directories To Clear");
 			FindRequiredDirectories(root);
 			//get each subdirectories file lists
 			LoadTargetFiles();
@@ -731,7 +809,7 @@ namespace OptiShutdown
 							{
 								tempdirs.Add(dinfo);
 								//just log them to display feedback
-								lsttasks.SelectedIndex = lsttasks.Items.Add("    " + dinfo.FullName);
+								AddTask("    " + dinfo.FullName);
 								lsttasks.Refresh();
 								found = true;
 
@@ -741,7 +819,7 @@ namespace OptiShutdown
 							{
 								cookiedirs.Add(dinfo);
 								//just log them to display feedback
-								lsttasks.SelectedIndex = lsttasks.Items.Add("    " + dinfo.FullName);
+								AddTask("    " + dinfo.FullName);
 								lsttasks.Refresh();
 								found = true;
 							}
@@ -923,6 +1001,19 @@ namespace OptiShutdown
 			
 				this.Close();
 
+		}
+
+		/// <summary>
+		/// Adds a line to the task list and selects it. Begin runs on a worker thread, and Mono's
+		/// Windows Forms hangs when that thread scrolls the list, so the thread that owns the list
+		/// changes it.
+		/// </summary>
+		private void AddTask(string line)
+		{
+			if(lsttasks.InvokeRequired)
+				lsttasks.Invoke(new MethodInvoker(delegate { AddTask(line); }));
+			else
+				lsttasks.SelectedIndex = lsttasks.Items.Add(line);
 		}
 
 		private void LoadForm(object sender, System.EventArgs e)
