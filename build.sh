@@ -14,5 +14,3 @@ gcc -shared -fPIC -O2 -o bin/libwinapi.so stubs/winapi.c
 # Launchers: the Mono runtime under each program's name, so that the process carries that name.
 cp -f /usr/bin/mono-sgen "bin/OptiShutdown Settings"
 cp -f /usr/bin/mono-sgen bin/OptiShutdown
-# The main program starts StartupPath + "\OptiShutdown Settings.exe": a file of that name beside bin/.
-ln -sfn "$PWD/bin/OptiShutdown Settings.exe" 'bin\OptiShutdown Settings.exe'

@@ -4,8 +4,12 @@ set -e -o pipefail
 cd "$(dirname "$0")"
 if [ -z "$DISPLAY" ]; then ./build.sh && exec xvfb-run -a -s "-screen 0 1024x768x24" bash "$0"; fi
 ./build.sh
-runner="$(dotnet nuget locals global-packages -l | sed 's/^[^ ]* //')xunit.runner.console/2.9.3/tools/net48/xunit.console.exe"
-dotnet build tests/SettingsTests -c Release -o bin/tests/SettingsTests -nologo -v q
+for t in SettingsTests MainTests; do dotnet build tests/$t -c Release -o bin/tests/$t -nologo -v q; done
+# The runner beside the tests: the programs write their logs beside the entry assembly.
+rm -rf bin/tests/runner && cp -r "$(dotnet nuget locals global-packages -l | sed 's/^[^ ]* //')xunit.runner.console/2.9.3/tools/net48" bin/tests/runner
+runner="$PWD/bin/tests/runner/xunit.console.exe"
+# The stand-ins for Windows, as start.sh sets them.
+export MONO_PATH="$PWD/bin/stubs" LD_LIBRARY_PATH="$PWD/bin" PATH="$PWD/stubs/path:$PATH"
 work=$(mktemp -d)
 status=0
 for t in bin/tests/*/*Tests.dll; do
