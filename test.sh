@@ -13,7 +13,7 @@ export MONO_PATH="$PWD/bin/stubs" LD_LIBRARY_PATH="$PWD/bin" PATH="$PWD/stubs/pa
 work=$(mktemp -d)
 status=0
 for t in bin/tests/*/*Tests.dll; do
-    (cd "$work" && HOME="$work" mono "$runner" "$OLDPWD/$t" -noappdomain -parallel none) | tee -a "$work/out" || status=1
+    (cd "$work" && HOME="$work" timeout 900 mono "$runner" "$OLDPWD/$t" -noappdomain -parallel none) | tee -a "$work/out" || status=1
 done
 awk -F'[:,] *' '/Total:/ {t+=$2; f+=$4+$6} END {print t-f " passed, " f " failed"}' "$work/out"
 rm -rf "$work"

@@ -111,7 +111,7 @@ namespace MainTests
 		/// <summary>
 		/// Runs start, which shows a dialog, and hands each form that comes on top to the next step
 		/// for its type, from the form's own message loop. A step that fails, or a minute without a new form,
-		/// closes every form and fails the test. It runs on a thread of its own, since the program
+		/// ends every dialog and fails the test. It runs on a thread of its own, since the program
 		/// ends with Application.Exit, which ends that thread's message loops.
 		/// </summary>
 		public static void Drive(Action start, params Step[] steps)
@@ -129,6 +129,7 @@ namespace MainTests
 					if (failure == null) failure = ex;
 					foreach (Form o in Application.OpenForms.Cast<Form>().Reverse().ToArray())
 						o.BeginInvoke(new MethodInvoker(o.Close));
+					Application.ExitThread();
 				};
 				tmr.Tick += delegate
 				{

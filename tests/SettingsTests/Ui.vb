@@ -48,7 +48,7 @@ Public Module Ui
     ''' <summary>
     ''' Runs start, which shows a dialog, and hands each form that comes on top to the next step. A
     ''' step runs from the message loop, so one that opens a nested dialog does not stop the driver.
-    ''' A step that fails, or a minute without a new form, closes every form and fails the test.
+    ''' A step that fails, or a minute without a new form, ends every dialog and fails the test.
     ''' </summary>
     Public Sub Drive(ByVal start As Action, ByVal ParamArray steps() As Action(Of Form))
         Dim done As Integer = 0, last As Form = Nothing, failure As Exception = Nothing
@@ -59,6 +59,8 @@ Public Module Ui
                                                 For Each o As Form In Application.OpenForms.Cast(Of Form)().Reverse().ToArray()
                                                     o.Close()
                                                 Next
+                                                ' Ends a dialog loop whose form is already gone.
+                                                Application.ExitThread()
                                             End Sub
         Seen.Clear()
         AddHandler tmr.Tick, Sub()

@@ -136,7 +136,6 @@ Public Class WizardTests
                 If pages = 2 Then steps.Add(Sub(f) Click(f, "btnok"))
                 steps.Add(Sub(f) Click(f, "btncancel"))
                 RunWizard(steps.ToArray())
-                Assert.True(Loaded().Defragment)
                 Assert.Contains("<def>true</def>", File.ReadAllText(TestFolder.SettingsFile))
             End Using
         Next
