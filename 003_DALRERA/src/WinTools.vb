@@ -22,10 +22,6 @@ Namespace WinTools
 
     End Class
 
-End Namespace
-
-Namespace WinTools
-
     ''' <summary>
     ''' The Windows API calls of WinTools. Under Mono the App.config maps these DLLs to the stand-in
     ''' library built from stubs/winapi.c.
