@@ -88,7 +88,7 @@ namespace MainTests
 						Until(() => t.Read("iexplore.log") != "");
 						Click(f, "btncancel");
 					}),
-					On<frmmain>(f => f.Close()));
+					On<frmmain>(f => Click(f, "btnquit")));
 				Assert.True(main.IsReadyToRun);
 				Assert.Matches(@"^http://www\.vendor\.example/purchase\.php\?ID=([0-9A-F]{16})+\n$", t.Read("iexplore.log"));
 			}
