@@ -123,7 +123,7 @@ Jump:
     End Sub
 
     Public Sub RunApp()
-        Me.startfrm = New startsettings(orgconfig)
+        Me.startfrm = New startsettings(custconfig)
         AddHandler startfrm.NavigateWiz, AddressOf NavigateWiz
         Me.startfrm.ShowDialog()
     End Sub

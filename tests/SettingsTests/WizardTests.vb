@@ -129,14 +129,18 @@ Public Class WizardTests
             Assert.True(Loaded().PromptBeforeRun)
             Assert.False(Loaded().Defragment)
         End Using
-        ' Cancel on the first and the last page; without a file the loaded settings are the defaults.
+        ' Cancel on the first page without a file, whose loaded settings are the defaults, and on
+        ' the default profile's summary from a file saved with the custom profile.
         For Each pages As Integer In New Integer() {1, 2}
             Using t As New TestFolder
                 Dim steps As New List(Of Action(Of Form))
-                If pages = 2 Then steps.Add(Sub(f) Click(f, "btnok"))
+                If pages = 2 Then
+                    Saved(Sub(s) s.UseDefaults = False)
+                    steps.Add(Sub(f) Click(f, "btnok"))
+                End If
                 steps.Add(Sub(f) Click(f, "btncancel"))
                 RunWizard(steps.ToArray())
-                Assert.Contains("<def>true</def>", File.ReadAllText(TestFolder.SettingsFile))
+                Assert.Equal(pages = 1, Loaded().UseDefaults)
             End Using
         Next
     End Sub
