@@ -162,6 +162,7 @@ Partial Public Class SettingsDialog
             End If
         Catch ioex As IOException
             Dim llp As Boolean = False
+            Dim tries As Integer = 0
 m:
             Try
                 ' StreamWriter with only a path overwrites the file, so the log keeps just the
@@ -172,14 +173,21 @@ m:
                 llp = True
             Catch ex As Exception
                 llp = False
+                tries += 1
+                Thread.Sleep(10)
             End Try
-            If llp = True Then Return retval
-            ' The log write is retried until it succeeds; only then is the partial list returned.
+            ' The log write is retried ten times, for example while the other scan thread has the
+            ' file open; then the partial list is returned, logged or not.
+            If llp = True Or tries = 10 Then Return retval
             GoTo m
         Catch ex As Exception
-            sw = New StreamWriter(Application.StartupPath & "\ErrorLog.log")
-            sw.WriteLine("SerchForDirectory(" & dname & ", " & root & ") " & ex.Message)
-            sw.Close()
+            ' A log that cannot be written, such as in a read-only folder, loses the line.
+            Try
+                sw = New StreamWriter(Application.StartupPath & "\ErrorLog.log")
+                sw.WriteLine("SerchForDirectory(" & dname & ", " & root & ") " & ex.Message)
+                sw.Close()
+            Catch
+            End Try
             Return retval
         End Try
 

@@ -78,7 +78,7 @@ Public Class confirm
             optstext &= "Clear temp directories: " & YNString(True) & vbCrLf & nm & "Protected temp directories" & vbCrLf
             optstext &= nm & nm & "NONE" & vbCrLf
             optstext &= "Empty recycle bin: " & YNString(True) & vbCrLf
-            optstext &= "Defragment drives: " & dfg & vbCrLf
+            optstext &= "Defragment drives: " & YNString(True) & vbCrLf
         End If
 
         lblopts.Text = optstext

@@ -29,7 +29,7 @@ Partial Public Class frmcustom
         oldconf = opts
         res = WizRes.NEXT_WIN
         ' Both scans start at once on foreground threads, so a scan still running keeps the
-        ' process alive. Back and OK abort them before closing.
+        ' process alive. Back, OK and Cancel abort them before closing.
         t1 = New Threading.Thread(New Threading.ThreadStart(AddressOf GetAllCookieDirectories))
         t1.Priority = Threading.ThreadPriority.AboveNormal
         t1.Start()
@@ -86,6 +86,8 @@ Partial Public Class frmcustom
     Private Sub btncancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btncancel.Click
         config = oldconf
         Me.DialogResult = Windows.Forms.DialogResult.Cancel
+        If Not t1 Is Nothing AndAlso t1.ThreadState = Threading.ThreadState.Running Then t1.Abort()
+        If Not t2 Is Nothing AndAlso t2.ThreadState = Threading.ThreadState.Running Then t2.Abort()
         RaiseEvent NavigeteWiz(Me, WizRes.QUIT_WIZ, config)
         Me.Close()
     End Sub
@@ -121,8 +123,9 @@ Partial Public Class frmcustom
             End If
         Catch ioe As IO.IOException
             ' This StreamWriter constructor overwrites the log, so only the latest error is kept.
-            ' The loop retries the write until one succeeds, for example while the other scan
+            ' The loop retries the write up to ten times, for example while the other scan
             ' thread has the file open.
+            Dim tries As Integer = 0
             Do
                 Try
                     Dim sw As New IO.StreamWriter(Application.StartupPath & "\ErrorLog.log")
@@ -130,14 +133,18 @@ Partial Public Class frmcustom
                     sw.Close()
                     Exit Do
                 Catch ex As Exception
+                    tries += 1
+                    Threading.Thread.Sleep(10)
                 End Try
-            Loop
+            Loop Until tries = 10
         Catch ex As Exception
-            ' Unlike the IOException case, a failure while writing the log here escapes the
-            ' function.
-            Dim sw As New IO.StreamWriter(Application.StartupPath & "\ErrorLog.log")
-            sw.WriteLine("SerchForDirectory(" & dname & ", " & root & ") " & ex.Message)
-            sw.Close()
+            ' A log that cannot be written, such as in a read-only folder, loses the line.
+            Try
+                Dim sw As New IO.StreamWriter(Application.StartupPath & "\ErrorLog.log")
+                sw.WriteLine("SerchForDirectory(" & dname & ", " & root & ") " & ex.Message)
+                sw.Close()
+            Catch
+            End Try
         End Try
         Return res
     End Function
