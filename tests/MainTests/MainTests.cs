@@ -17,6 +17,12 @@ namespace MainTests
 	{
 		private static readonly Step Continue = On<frmtrial>(f => Click(f, "btncancel"));
 
+		/// <summary>As under a debugger: a control changed from a thread other than its own throws.</summary>
+		static MainTests()
+		{
+			Control.CheckForIllegalCrossThreadCalls = true;
+		}
+
 		/// <summary>Creates frmmain and shows it when it is ready, as frmmain.Main does.</summary>
 		private static frmmain Run(params Step[] steps)
 		{
@@ -152,13 +158,12 @@ namespace MainTests
 				Drive(frmmain.Main, Continue, On<frmprompt>(f => Click(f, "btnyes")),
 					On<frmtotals>(f =>
 					{
-						Until(() => Find(f, "lbltotal").Text != "");
 						// Temp: a.tmp, nested.tmp, page.htm, both files under Keep/Temp; the protected cookie is left out.
 						Assert.Equal(new string[] { "5", "1", "1", "7" }, new string[] { "lbltemptotal", "lblcooktotal", "lblrectotal", "lbltotal" }.Select(n => Find(f, n).Text));
 						Assert.Equal("0.5Mb", Find(f, "lblrecsize").Text);
 						Assert.Equal("1.5Mb", Find(f, "lblttlsize").Text);
 						Until(() => Find(f, "lbldesc").Text == "Cleanup in 0:8");
-					}));
+					}, f => Find(f, "lbltotal").Text != ""));
 				foreach (string p in gone) Assert.False(File.Exists(p), p);
 				foreach (string p in kept) Assert.True(File.Exists(p), p);
 				Assert.Empty(Directory.GetFileSystemEntries(Path.Combine(t.Root, "home/.local/share/Trash/files")));
@@ -182,11 +187,7 @@ namespace MainTests
 				string temp = t.Make("WINDOWS/Temp/a.tmp");
 				string bin = t.Trash("old.bin", 10);
 				TestFolder.Save(s => s.PromptBeforeRun = false);
-				frmmain main = Run(Continue, On<frmtotals>(f =>
-				{
-					Until(() => Find(f, "lbltotal").Text != "");
-					Click(f, "btnquit");
-				}));
+				frmmain main = Run(Continue, On<frmtotals>(f => Click(f, "btnquit"), f => Find(f, "lbltotal").Text != ""));
 				Assert.True(File.Exists(temp) && File.Exists(bin));
 				Assert.Equal("", t.Read("exitwindows.log") + t.Read("diskeeper.log"));
 				Assert.Equal("Operation canceled, closing OptiShutdown", Find(main, "lblstat").Text);

@@ -96,13 +96,15 @@ namespace MainTests
 	{
 		public Type Type;
 		public Action<Form> Act;
+		/// <summary>Waited for on the form's own loop, not inside one of its handlers, which a step's own wait would block.</summary>
+		public Func<Form, bool> Ready;
 	}
 
 	public static class Ui
 	{
-		public static Step On<T>(Action<T> act) where T : Form
+		public static Step On<T>(Action<T> act, Func<T, bool> ready = null) where T : Form
 		{
-			return new Step { Type = typeof(T), Act = f => act((T)f) };
+			return new Step { Type = typeof(T), Act = f => act((T)f), Ready = f => ready == null || ready((T)f) };
 		}
 
 		/// <summary>Every form type the last Drive saw open.</summary>
@@ -136,13 +138,13 @@ namespace MainTests
 					Form f = null;
 					foreach (Form o in Application.OpenForms)
 					{
-						if (!o.Visible || o.WindowState == FormWindowState.Minimized) continue;
+						if (!o.Visible || !o.Enabled || o.WindowState == FormWindowState.Minimized) continue;
 						f = o;
 						if (!Seen.Contains(o.GetType())) Seen.Add(o.GetType());
 					}
 					if (failure == null && DateTime.Now - since > TimeSpan.FromMinutes(1))
 						abort(new TimeoutException("no step for " + (f == null ? "no form" : f.GetType().Name)));
-					if (f == null || f == last || done >= steps.Length || failure != null || !steps[done].Type.IsInstanceOfType(f)) return;
+					if (f == null || f == last || done >= steps.Length || failure != null || !steps[done].Type.IsInstanceOfType(f) || !steps[done].Ready(f)) return;
 					last = f;
 					since = DateTime.Now;
 					Action<Form> s = steps[done++].Act;

@@ -107,6 +107,8 @@ namespace OptiShutdown
 					if(prompt.ShowDialog() == DialogResult.No)
 					{
 						runapp = false;
+						// Nothing runs, so the logs of the last run are left as they are.
+						return;
 					}
 				}
 
@@ -459,11 +461,11 @@ namespace OptiShutdown
 		{
 			if(options.ProgramEnabled)
 			{
-				lblstat.Text = "Gathering up files to be deleted (Step 1 of 7)";
+				OnFormThread(delegate { lblstat.Text = "Gathering up files to be deleted (Step 1 of 7)"; });
 				InitializeFileData();
 				AddTask("Loading Pre-Clean Analasys...");
-				lsttasks.Refresh();
-				System.Windows.Forms.Application.DoEvents();
+				OnFormThread(lsttasks.Refresh);
+				OnFormThread(System.Windows.Forms.Application.DoEvents);
 
 				if(! DisplayAnalasys())
 				{
@@ -475,21 +477,23 @@ namespace OptiShutdown
 					EmtyRecycleBin();
 
 					success.WriteLine("--------Defragment Drive --------");
-					lblstat.Text = "Defragmenting hard drive (Step 6 of 7)";
+					OnFormThread(delegate { lblstat.Text = "Defragmenting hard drive (Step 6 of 7)"; });
 					RunDefrag();
 					success.WriteLine("Exiting Windows at:" + System.DateTime.Now.ToShortDateString() + System.DateTime.Now.ToShortTimeString());
 					// The logs are closed before DoExitWin so their buffered text reaches disk
 					// before Windows exits.
 					errors.Close();
 					success.Close();
-					lblstat.Text = "Shutting down Windows (Step 7 of 7)";
+					OnFormThread(delegate { lblstat.Text = "Shutting down Windows (Step 7 of 7)"; });
 					WinShutDown.DoExitWin(8);
 				}
 				else
 				{
-					lblstat.Text = "Operation canceled, closing OptiShutdown";
+					errors.Close();
+					success.Close();
+					OnFormThread(delegate { lblstat.Text = "Operation canceled, closing OptiShutdown"; });
 				}
-				this.Close();
+				OnFormThread(this.Close);
 			}
 			else
 			{
@@ -497,7 +501,7 @@ namespace OptiShutdown
 				errors.Close();
 				success.Close();
 				WinShutDown.DoExitWin(8);
-				this.Close();
+				OnFormThread(this.Close);
 			}
 
 		
@@ -670,7 +674,7 @@ namespace OptiShutdown
 			// not only during gathering.
 			if(options.ClearTemps)
 			{
-				lblstat.Text = "Deleting temporary files (Step 3 of 7)";
+				OnFormThread(delegate { lblstat.Text = "Deleting temporary files (Step 3 of 7)"; });
 				if(tempfiles.Count > 0)
 					for(idx = 0; idx < tempfiles.Count; idx++)
 					{
@@ -681,7 +685,7 @@ namespace OptiShutdown
 							{
 								((FileInfo)tempfiles[idx]).Delete();
 								AddTask("DELETED: " + bname);
-								lsttasks.Refresh();
+								OnFormThread(lsttasks.Refresh);
 								success.WriteLine(bname);
 							}
 							else
@@ -707,7 +711,7 @@ namespace OptiShutdown
 
 			if(options.DeleteCookies)
 			{
-				lblstat.Text = "Deleting cookies (Step 4 of 7)";
+				OnFormThread(delegate { lblstat.Text = "Deleting cookies (Step 4 of 7)"; });
 				if(cookies.Count > 0)
 					for(idx = 0; idx < cookies.Count; idx++)
 					{
@@ -718,7 +722,7 @@ namespace OptiShutdown
 							{
 								((FileInfo)cookies[idx]).Delete();
 								AddTask("DELETED: " + bname);
-								lsttasks.Refresh();
+								OnFormThread(lsttasks.Refresh);
 								success.WriteLine(bname);
 							}
 							else
@@ -746,13 +750,15 @@ namespace OptiShutdown
 		{
 			if(options.EmptyRecycleBin)
 			{
-				lblstat.Text = "Emptying recycle bin (Step 5 of 7)";
+				OnFormThread(delegate { lblstat.Text = "Emptying recycle bin (Step 5 of 7)"; });
 				RecycleBin bin = new RecycleBin();
 				// The count is read before emptying, so the message shows how many files were
 				// there.
 				AddTask("Emptying " + bin.TotalNumberOfFiles.ToString() + " files from the recycle bin.");
-				lsttasks.Refresh();
-				bin.EmptyRecycleBin(this.Handle);
+				OnFormThread(lsttasks.Refresh);
+				IntPtr handle = IntPtr.Zero;
+				OnFormThread(delegate { handle = this.Handle; });
+				bin.EmptyRecycleBin(handle);
 			}
 			
 		}
@@ -769,11 +775,11 @@ namespace OptiShutdown
 
 		private bool DisplayAnalasys()
 		{
-			 lblstat.Text = "Displaying pre-clean analysis (Step 2 of 7)";
+			 OnFormThread(delegate { lblstat.Text = "Displaying pre-clean analysis (Step 2 of 7)"; });
 			frmtotals totals = new frmtotals(tempfiles,cookies,errors);
-			this.WindowState = System.Windows.Forms.FormWindowState.Minimized;
-			totals.ShowDialog();
-			this.WindowState = FormWindowState.Normal;
+			OnFormThread(delegate { this.WindowState = FormWindowState.Minimized; });
+			OnFormThread(delegate { totals.ShowDialog(); });
+			OnFormThread(delegate { this.WindowState = FormWindowState.Normal; });
 			return totals.DialogCanceled;
 		}
 
@@ -795,7 +801,7 @@ namespace OptiShutdown
 			if(localdirs.Length > 0)
 				for(idx = 0; idx < localdirs.Length; idx++)
 				{
-					System.Windows.Forms.Application.DoEvents(); //let the dialog set some info
+					OnFormThread(System.Windows.Forms.Application.DoEvents); //let the dialog set some info
 					try 
 					{
 						dinfo = new DirectoryInfo(localdirs[idx]);
@@ -810,7 +816,7 @@ namespace OptiShutdown
 								tempdirs.Add(dinfo);
 								//just log them to display feedback
 								AddTask("    " + dinfo.FullName);
-								lsttasks.Refresh();
+								OnFormThread(lsttasks.Refresh);
 								found = true;
 
 							}
@@ -820,7 +826,7 @@ namespace OptiShutdown
 								cookiedirs.Add(dinfo);
 								//just log them to display feedback
 								AddTask("    " + dinfo.FullName);
-								lsttasks.Refresh();
+								OnFormThread(lsttasks.Refresh);
 								found = true;
 							}
 
@@ -894,19 +900,26 @@ namespace OptiShutdown
 		}
 
 		/// <summary>
-		/// Returns every file in the folder and all its subfolders, top folder first. Errors are
-		/// not caught here.
+		/// Returns every file in the folder and all its subfolders, top folder first. A folder
+		/// that cannot be read is logged and left out.
 		/// </summary>
 		private ArrayList FilesFromDirectory(DirectoryInfo dir)
 		{
 			ArrayList items = new ArrayList();
-			items.AddRange(dir.GetFiles());
-			if(dir.GetDirectories().Length > 0)
+			try
 			{
-				for(int idx = 0; idx < dir.GetDirectories().Length; idx++)
+				items.AddRange(dir.GetFiles());
+				if(dir.GetDirectories().Length > 0)
 				{
-					items.AddRange(FilesFromDirectory( (DirectoryInfo)dir.GetDirectories().GetValue(idx)));
+					for(int idx = 0; idx < dir.GetDirectories().Length; idx++)
+					{
+						items.AddRange(FilesFromDirectory( (DirectoryInfo)dir.GetDirectories().GetValue(idx)));
+					}
 				}
+			}
+			catch(Exception e)
+			{
+				errors.WriteLine(e.Message);
 			}
 			return items;
 		}
@@ -996,7 +1009,14 @@ namespace OptiShutdown
 
 				//kill threads
 				if(defragproc != null) //just incase they click this button right when this program loads.
-					defragproc.Kill();
+					try
+					{
+						defragproc.Kill();
+					}
+					catch(InvalidOperationException)
+					{
+						//it has already exited
+					}
 				t.Abort();
 			
 				this.Close();
@@ -1014,6 +1034,19 @@ namespace OptiShutdown
 				lsttasks.Invoke(new MethodInvoker(delegate { AddTask(line); }));
 			else
 				lsttasks.SelectedIndex = lsttasks.Items.Add(line);
+		}
+
+		/// <summary>
+		/// Runs a change of this form or its controls on the thread that owns them, as AddTask
+		/// does. The task list is asked, since Mono's form answers InvokeRequired false and
+		/// runs Invoke on the calling thread.
+		/// </summary>
+		private void OnFormThread(MethodInvoker change)
+		{
+			if(lsttasks.InvokeRequired)
+				lsttasks.Invoke(change);
+			else
+				change();
 		}
 
 		private void LoadForm(object sender, System.EventArgs e)

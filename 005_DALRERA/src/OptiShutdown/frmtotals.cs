@@ -77,18 +77,20 @@ namespace OptiShutdown
 
 
 		/// <summary>
-		/// Runs on the thread started in frmtotals_Load. The counts must be set before InitGUI
-		/// reads them. The countdown starts only after the totals are shown.
+		/// Runs on the thread started in frmtotals_Load; InitGUI sets the labels on the form's own
+		/// thread, reached through a label since Mono's form runs Invoke on the calling thread.
+		/// The counts must be set before InitGUI reads them. The countdown starts only after the
+		/// totals are shown.
 		/// </summary>
 		private void Begin()
 		{
 			CalculateTotals();
-			InitGUI();
+			lbltotal.Invoke(new MethodInvoker(InitGUI));
 			this.tmrwarn.Enabled = true;
 		}
 		private void InitGUI()
 		{
-			//called by a thread
+			//called by a thread, through the form's own thread
 			DALRERA.WinTools.RecycleBin rb = new DALRERA.WinTools.RecycleBin();
 			//style the folks
 			lbltemptotal.Text = tempt.ToString();
