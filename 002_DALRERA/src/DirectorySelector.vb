@@ -75,8 +75,8 @@ Imports System.ComponentModel
 
 	Private Function GetSafeDirs() As String()
 		Dim tmp() As String
-		If lstdirs.CheckedItems.Count < 0 Then
-			ReDim tmp(lstdirs.CheckedItems.Count)
+		If lstdirs.CheckedItems.Count > 0 Then
+			ReDim tmp(lstdirs.CheckedItems.Count - 1)
 			For i As Integer = 0 To lstdirs.CheckedItems.Count - 1 Step 1
 				tmp(i) = DirectCast(lstdirs.CheckedItems(i), System.IO.DirectoryInfo).FullName
 			Next
