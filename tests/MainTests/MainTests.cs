@@ -222,11 +222,7 @@ namespace MainTests
 				{
 					TestFolder.Save(s => s.PromptBeforeRun = false);
 					DateTime begun = DateTime.Now;
-					frmmain main = Run(Continue, On<frmtotals>(f => { }), On<frmmain>(f =>
-					{
-						Until(() => t.Read("diskeeper.log") != "");
-						Click(f, "btnquit");
-					}));
+					frmmain main = Run(Continue, On<frmtotals>(f => { }), On<frmmain>(f => Click(f, "btnquit"), f => t.Read("diskeeper.log") != ""));
 					Assert.True(DateTime.Now - begun < TimeSpan.FromSeconds(30));
 					Thread.Sleep(1000);
 					Assert.Equal("started\n", t.Read("diskeeper.log"));
