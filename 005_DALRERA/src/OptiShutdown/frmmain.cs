@@ -777,9 +777,12 @@ namespace OptiShutdown
 		{
 			 OnFormThread(delegate { lblstat.Text = "Displaying pre-clean analysis (Step 2 of 7)"; });
 			frmtotals totals = new frmtotals(tempfiles,cookies,errors);
-			OnFormThread(delegate { this.WindowState = FormWindowState.Minimized; });
-			OnFormThread(delegate { totals.ShowDialog(); });
-			OnFormThread(delegate { this.WindowState = FormWindowState.Normal; });
+			OnFormThread(delegate
+			{
+				this.WindowState = FormWindowState.Minimized;
+				totals.ShowDialog();
+				this.WindowState = FormWindowState.Normal;
+			});
 			return totals.DialogCanceled;
 		}
 
@@ -1030,16 +1033,13 @@ namespace OptiShutdown
 		/// </summary>
 		private void AddTask(string line)
 		{
-			if(lsttasks.InvokeRequired)
-				lsttasks.Invoke(new MethodInvoker(delegate { AddTask(line); }));
-			else
-				lsttasks.SelectedIndex = lsttasks.Items.Add(line);
+			OnFormThread(delegate { lsttasks.SelectedIndex = lsttasks.Items.Add(line); });
 		}
 
 		/// <summary>
-		/// Runs a change of this form or its controls on the thread that owns them, as AddTask
-		/// does. The task list is asked, since Mono's form answers InvokeRequired false and
-		/// runs Invoke on the calling thread.
+		/// Runs a change of this form or its controls on the thread that owns them. The task list
+		/// is asked, since Mono's form answers InvokeRequired false and runs Invoke on the calling
+		/// thread.
 		/// </summary>
 		private void OnFormThread(MethodInvoker change)
 		{
