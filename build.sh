@@ -8,7 +8,7 @@ if ! dpkg -s $pkgs >/dev/null 2>&1; then
     apt-get update -qq
     DEBIAN_FRONTEND=noninteractive apt-get install -y -qq --no-install-recommends $pkgs >/dev/null
 fi
-dotnet build 005_DALRERA/src/OptiShutdown.csproj -c Release -o bin -nologo -v q
+dotnet build OptiShutdown/OptiShutdown.csproj -c Release -o bin -nologo -v q
 dotnet build example -c Release -o bin/example -nologo -v q
 dotnet build stubs/System.Management -c Release -o bin/stubs -nologo -v q
 gcc -shared -fPIC -O2 -o bin/libwinapi.so stubs/winapi.c

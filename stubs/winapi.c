@@ -1,6 +1,6 @@
 /*
  * Stand-in for the shell32, user32 and advapi32 calls of DALRERA.WinTools under Mono (the
- * dllmap in 003_DALRERA/src/App.config points them here).
+ * dllmap in DALRERA/App.config points them here).
  * The recycle bin is the user's trash ($XDG_DATA_HOME/Trash, else ~/.local/share/Trash): counted
  * and emptied for real. ExitWindowsEx powers nothing off: it appends the request to
  * exitwindows.log in the current folder. The privilege calls succeed.
