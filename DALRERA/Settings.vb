@@ -1,6 +1,5 @@
 Imports System.Runtime.Serialization.Formatters.Soap
 Imports System.IO
-Imports Cookies
 
 <Serializable()> Public Class DefaultSettings
 

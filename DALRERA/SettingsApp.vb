@@ -1,5 +1,3 @@
-Imports DALRERA.OptiSettings
-Imports DALRERA.OptiSettings.WizRes
 Imports System.Windows.Forms
 Imports System.Runtime.InteropServices
 Imports Microsoft.Win32
@@ -156,7 +154,7 @@ Jump:
                     Me.custconfig.UseDefaults = False
 
                     Me.custfrm = New frmcustom(custconfig)
-                    AddHandler custfrm.NavigeteWiz, AddressOf NavigateWiz
+                    AddHandler custfrm.NavigateWiz, AddressOf NavigateWiz
 
                     Me.custfrm.Location = sender.Location
 
@@ -203,7 +201,7 @@ Jump:
                     Me.startfrm.ShowDialog()
                 Else
                     Me.custfrm = New frmcustom(custconfig)
-                    AddHandler custfrm.NavigeteWiz, AddressOf NavigateWiz
+                    AddHandler custfrm.NavigateWiz, AddressOf NavigateWiz
 
                     Me.custfrm.Location = sender.Location
                     Me.confirmfrm.Close()

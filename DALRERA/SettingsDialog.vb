@@ -74,20 +74,20 @@ Partial Public Class SettingsDialog
                 DirectoryPathStringArray.SetValue(CType(source(i), DirectoryInfo).FullName, i)
             Next i
         End If
-        If CType(DirectoryPathStringArray, String()) Is Nothing Then DirectoryPathStringArray = New String() {}
+        If DirectoryPathStringArray Is Nothing Then DirectoryPathStringArray = New String() {}
 
     End Function
 
-    Private Function GetProtectedTempPathes() As String()
+    Private Function GetProtectedTempPaths() As String()
 
         If Not config.ProtectedTempDirectories Is Nothing Then
             If config.ProtectedTempDirectories.Length > 0 Then
                 Dim i As Integer
                 ' Sized the same way: 2 saved folders give 3 slots. Returns Nothing when none are
                 ' saved, and a Nothing entry stays Nothing.
-                GetProtectedTempPathes = New String(config.ProtectedTempDirectories.Length) {}
+                GetProtectedTempPaths = New String(config.ProtectedTempDirectories.Length) {}
                 For i = 0 To config.ProtectedTempDirectories.Length - 1
-                    If Not config.ProtectedTempDirectories(i) Is Nothing Then GetProtectedTempPathes.SetValue(config.ProtectedTempDirectories(i).FullName, i)
+                    If Not config.ProtectedTempDirectories(i) Is Nothing Then GetProtectedTempPaths.SetValue(config.ProtectedTempDirectories(i).FullName, i)
                 Next i
             End If
         End If
@@ -116,7 +116,7 @@ Partial Public Class SettingsDialog
             ' An empty list returns Nothing.
             ArraylistToDirectoryInfoArray = New DirectoryInfo(alist.Count) {}
             For i = 0 To alist.Count - 1
-                ArraylistToDirectoryInfoArray.SetValue(CType(alist(i), DirectoryInfo), i)
+                ArraylistToDirectoryInfoArray.SetValue(alist(i), i)
             Next i
         End If
     End Function
@@ -124,18 +124,18 @@ Partial Public Class SettingsDialog
     Private Sub GetAllTempDirectories()
 
         ' Runs on t2. tempdirs is assigned only after the full scan of c:\ for "temp" completes.
-        tempdirs = SerchForDirectory("temp", "c:\")
-        tempdirs.AddRange(SerchForDirectory("temporary internet files", "c:\"))
+        tempdirs = SearchForDirectory("temp", "c:\")
+        tempdirs.AddRange(SearchForDirectory("temporary internet files", "c:\"))
 
     End Sub
 
     Private Sub GetAllCookieDirectories()
 
         ' Runs on t1. cookdirs is assigned only when the scan completes.
-        cookdirs = SerchForDirectory("cookies", "c:\")
+        cookdirs = SearchForDirectory("cookies", "c:\")
     End Sub
 
-    Private Function SerchForDirectory(ByVal dname As String, ByVal root As String) As ArrayList
+    Private Function SearchForDirectory(ByVal dname As String, ByVal root As String) As ArrayList
 
         Dim retval As ArrayList
         Dim i As Integer
@@ -157,7 +157,7 @@ Partial Public Class SettingsDialog
             subdirs = dir.GetDirectories()
             If subdirs.Length > 0 Then
                 For i = 0 To subdirs.Length - 1
-                    retval.AddRange(SerchForDirectory(dname, subdirs(i).FullName))
+                    retval.AddRange(SearchForDirectory(dname, subdirs(i).FullName))
                 Next
             End If
         Catch ioex As IOException
@@ -168,7 +168,7 @@ m:
                 ' StreamWriter with only a path overwrites the file, so the log keeps just the
                 ' last error.
                 sw = New StreamWriter(Application.StartupPath & "\ErrorLog.log")
-                sw.WriteLine("SerchForDirectory(" & dname & ", " & root & ") " & ioex.Message)
+                sw.WriteLine("SearchForDirectory(" & dname & ", " & root & ") " & ioex.Message)
                 sw.Close()
                 llp = True
             Catch ex As Exception
@@ -184,7 +184,7 @@ m:
             ' A log that cannot be written, such as in a read-only folder, loses the line.
             Try
                 sw = New StreamWriter(Application.StartupPath & "\ErrorLog.log")
-                sw.WriteLine("SerchForDirectory(" & dname & ", " & root & ") " & ex.Message)
+                sw.WriteLine("SearchForDirectory(" & dname & ", " & root & ") " & ex.Message)
                 sw.Close()
             Catch
             End Try
@@ -298,7 +298,7 @@ m:
         If Not ending Then
 
 
-            tempviewer = New DirectorySelector(ArraylistToDirectoryInfoArray(tempdirs), GetProtectedTempPathes())
+            tempviewer = New DirectorySelector(ArraylistToDirectoryInfoArray(tempdirs), GetProtectedTempPaths())
             tempviewer.DialogComment = "Select directories in list that you would like PrisaRen OptiShutdown to not clear"
             tempviewer.DialogTitle = "Set Protected Temp Directories"
             tempviewer.ShowDialog()

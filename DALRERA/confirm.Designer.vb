@@ -17,7 +17,7 @@ Partial Class confirm
 
     Friend WithEvents Panel1 As System.Windows.Forms.Panel
     Friend WithEvents lblopts As System.Windows.Forms.TextBox
-    Friend WithEvents Button1 As System.Windows.Forms.Button
+    Friend WithEvents btnback As System.Windows.Forms.Button
     Friend WithEvents btnok As System.Windows.Forms.Button
     Friend WithEvents btncancel As System.Windows.Forms.Button
     Friend WithEvents PictureBox2 As System.Windows.Forms.PictureBox
@@ -30,7 +30,7 @@ Partial Class confirm
         Me.Label6 = New System.Windows.Forms.Label
         Me.lblopts = New System.Windows.Forms.TextBox
         Me.Panel1 = New System.Windows.Forms.Panel
-        Me.Button1 = New System.Windows.Forms.Button
+        Me.btnback = New System.Windows.Forms.Button
         Me.btnok = New System.Windows.Forms.Button
         Me.btncancel = New System.Windows.Forms.Button
         Me.SuspendLayout()
@@ -70,17 +70,17 @@ Partial Class confirm
         '
         'Panel1
         '
-        Me.Panel1.Controls.AddRange(New System.Windows.Forms.Control() {Me.Button1, Me.btnok, Me.btncancel})
+        Me.Panel1.Controls.AddRange(New System.Windows.Forms.Control() {Me.btnback, Me.btnok, Me.btncancel})
         Me.Panel1.Dock = System.Windows.Forms.DockStyle.Bottom
         Me.Panel1.Name = "Panel1"
         Me.Panel1.Size = New System.Drawing.Size(360, 40)
         '
-        'Button1
+        'btnback
         '
-        Me.Button1.Location = New System.Drawing.Point(112, 8)
-        Me.Button1.Name = "Button1"
-        Me.Button1.TabIndex = 0
-        Me.Button1.Text = "< Back"
+        Me.btnback.Location = New System.Drawing.Point(112, 8)
+        Me.btnback.Name = "btnback"
+        Me.btnback.TabIndex = 0
+        Me.btnback.Text = "< Back"
         '
         'btnok
         '

@@ -1,5 +1,4 @@
 Imports System.Windows.Forms
-Imports OptionsTool
 ''' <summary>
 ''' Handlers get the sending form, the chosen step and the settings object, which may have been
 ''' changed.
@@ -91,7 +90,7 @@ Public Class confirm
     Public Function YNString(ByVal val As Boolean) As String
         Return If(val, "Yes", "No")
     End Function
-    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
+    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnback.Click
         ' Back also returns OK, so a caller using ShowDialog cannot tell Back from Finish by
         ' DialogResult; it must read the WizRes passed to NavigateWiz.
         Me.DialogResult = Windows.Forms.DialogResult.OK

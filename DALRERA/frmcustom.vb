@@ -1,5 +1,5 @@
 Partial Public Class frmcustom
-    Public Event NavigeteWiz As NextWindow
+    Public Event NavigateWiz As NextWindow
     Private config As Settings, oldconf As Settings, res As WizRes
     Private cookdirs As ArrayList, tempdirs As ArrayList
     Private cookieview As CookieViewer
@@ -50,7 +50,7 @@ Partial Public Class frmcustom
         chkcookies.Checked = config.DeleteCookies
     End Sub
 
-    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnback.Click
+    Private Sub btnback_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnback.Click
         ' Back also saves the current check boxes into config before returning to the previous
         ' page.
         Me.DialogResult = Windows.Forms.DialogResult.OK
@@ -64,12 +64,10 @@ Partial Public Class frmcustom
         End With
         If Not t1 Is Nothing AndAlso t1.ThreadState = Threading.ThreadState.Running Then t1.Abort()
         If Not t2 Is Nothing AndAlso t2.ThreadState = Threading.ThreadState.Running Then t2.Abort()
-        RaiseEvent NavigeteWiz(Me, WizRes.PREV_WIN, config)
+        RaiseEvent NavigateWiz(Me, WizRes.PREV_WIN, config)
         Me.Close()
-        Exit Sub
     End Sub
     Private Sub btnok_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnok.Click
-        Me.DialogResult = Windows.Forms.DialogResult.OK
         Me.DialogResult = Windows.Forms.DialogResult.OK
         config.ClearTemps = chktemps.Checked
         config.Defragment = chkdefrag.Checked
@@ -78,7 +76,7 @@ Partial Public Class frmcustom
         config.ProgramEnabled = True
         config.PromptBeforeRun = chkprompt.Checked
         ' Here the event is raised before the scans are aborted; Back aborts them first.
-        RaiseEvent NavigeteWiz(Me, WizRes.NEXT_WIN, config)
+        RaiseEvent NavigateWiz(Me, WizRes.NEXT_WIN, config)
         If Not t1 Is Nothing AndAlso t1.ThreadState = Threading.ThreadState.Running Then t1.Abort()
         If Not t2 Is Nothing AndAlso t2.ThreadState = Threading.ThreadState.Running Then t2.Abort()
         Me.Close()
@@ -88,18 +86,18 @@ Partial Public Class frmcustom
         Me.DialogResult = Windows.Forms.DialogResult.Cancel
         If Not t1 Is Nothing AndAlso t1.ThreadState = Threading.ThreadState.Running Then t1.Abort()
         If Not t2 Is Nothing AndAlso t2.ThreadState = Threading.ThreadState.Running Then t2.Abort()
-        RaiseEvent NavigeteWiz(Me, WizRes.QUIT_WIZ, config)
+        RaiseEvent NavigateWiz(Me, WizRes.QUIT_WIZ, config)
         Me.Close()
     End Sub
     ''' <summary>
     ''' Runs on t2. tempdirs stays Nothing until the first search returns.
     ''' </summary>
     Private Sub GetAllTempDirectories()
-        tempdirs = SerchForDirectory("temp", "c:\")
-        tempdirs.AddRange(SerchForDirectory("temporary internet files", "c:\"))
+        tempdirs = SearchForDirectory("temp", "c:\")
+        tempdirs.AddRange(SearchForDirectory("temporary internet files", "c:\"))
     End Sub
     Private Sub GetAllCookieDirectories()
-        cookdirs = SerchForDirectory("cookies", "c:\")
+        cookdirs = SearchForDirectory("cookies", "c:\")
     End Sub
     ''' <summary>
     ''' Walks root depth first and collects every folder whose name matches dname, ignoring case. A
@@ -107,7 +105,7 @@ Partial Public Class frmcustom
     ''' reported. An error in one branch is logged and the results gathered so far are still
     ''' returned.
     ''' </summary>
-    Private Function SerchForDirectory(ByVal dname As String, ByVal root As String) As ArrayList
+    Private Function SearchForDirectory(ByVal dname As String, ByVal root As String) As ArrayList
         Dim res As New ArrayList, inf As IO.DirectoryInfo, dinfs() As IO.DirectoryInfo
         inf = New IO.DirectoryInfo(root)
         Try
@@ -118,7 +116,7 @@ Partial Public Class frmcustom
             dinfs = inf.GetDirectories
             If dinfs.Length > 0 Then
                 For i As Integer = 0 To dinfs.Length - 1
-                    res.AddRange(SerchForDirectory(dname, dinfs(i).FullName))
+                    res.AddRange(SearchForDirectory(dname, dinfs(i).FullName))
                 Next
             End If
         Catch ioe As IO.IOException
@@ -129,7 +127,7 @@ Partial Public Class frmcustom
             Do
                 Try
                     Dim sw As New IO.StreamWriter(Application.StartupPath & "\ErrorLog.log")
-                    sw.WriteLine("SerchForDirectory(" & dname & ", " & root & ") " & ioe.Message)
+                    sw.WriteLine("SearchForDirectory(" & dname & ", " & root & ") " & ioe.Message)
                     sw.Close()
                     Exit Do
                 Catch ex As Exception
@@ -141,7 +139,7 @@ Partial Public Class frmcustom
             ' A log that cannot be written, such as in a read-only folder, loses the line.
             Try
                 Dim sw As New IO.StreamWriter(Application.StartupPath & "\ErrorLog.log")
-                sw.WriteLine("SerchForDirectory(" & dname & ", " & root & ") " & ex.Message)
+                sw.WriteLine("SearchForDirectory(" & dname & ", " & root & ") " & ex.Message)
                 sw.Close()
             Catch
             End Try
@@ -177,7 +175,7 @@ Partial Public Class frmcustom
             f.Close()
         End If
         If Not ending Then
-            tempviewer = New DirectorySelector(ArraylistToDirectoryInfoArray(tempdirs), GetProtectedTempPathes)
+            tempviewer = New DirectorySelector(ArraylistToDirectoryInfoArray(tempdirs), GetProtectedTempPaths)
             tempviewer.DialogComment = "Select directories in list that you would like PrisaRen OptiShutdown to not clear"
             tempviewer.DialogTitle = "Set Protected Temp Directories"
             tempviewer.ShowDialog()
@@ -254,12 +252,12 @@ Partial Public Class frmcustom
     ''' Same shape as ArraylistToDirectoryInfoArray: Length + 1 slots, with Nothing in the last slot
     ''' and wherever a stored directory is Nothing. Returns Nothing when no directories are stored.
     ''' </summary>
-    Private Function GetProtectedTempPathes() As String()
+    Private Function GetProtectedTempPaths() As String()
         If Not config.ProtectedTempDirectories Is Nothing AndAlso config.ProtectedTempDirectories.Length > 0 Then
-            ReDim GetProtectedTempPathes(config.ProtectedTempDirectories.Length)
+            ReDim GetProtectedTempPaths(config.ProtectedTempDirectories.Length)
             For i As Integer = 0 To config.ProtectedTempDirectories.Length - 1
                 If Not config.ProtectedTempDirectories(i) Is Nothing Then
-                    GetProtectedTempPathes.SetValue(config.ProtectedTempDirectories(i).FullName, i)
+                    GetProtectedTempPaths.SetValue(config.ProtectedTempDirectories(i).FullName, i)
                 End If
             Next
         End If

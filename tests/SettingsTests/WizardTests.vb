@@ -119,7 +119,7 @@ Public Class WizardTests
                       End Sub,
                       Sub(f)
                           Assert.Contains("Prompt: No", Summary(f))
-                          Click(f, "Button1")
+                          Click(f, "btnback")
                       End Sub,
                       Sub(f)
                           Assert.IsType(Of frmcustom)(f)
