@@ -18,8 +18,8 @@ namespace DALRERA
 		private System.Windows.Forms.Label lblactive;
 		private System.Windows.Forms.Label lblinactive;
 		private System.Windows.Forms.Label lbldays;
-		private System.Windows.Forms.Button btn1;
-		private System.Windows.Forms.Button btn3;
+		private System.Windows.Forms.Button btnpurchase;
+		private System.Windows.Forms.Button btnregapp;
 		private System.Windows.Forms.Button btncancel;
 		private System.ComponentModel.IContainer components;
 		/// <summary>
@@ -128,8 +128,8 @@ namespace DALRERA
 			this.lblactive = new System.Windows.Forms.Label();
 			this.lblinactive = new System.Windows.Forms.Label();
 			this.lbldays = new System.Windows.Forms.Label();
-			this.btn1 = new System.Windows.Forms.Button();
-			this.btn3 = new System.Windows.Forms.Button();
+			this.btnpurchase = new System.Windows.Forms.Button();
+			this.btnregapp = new System.Windows.Forms.Button();
 			this.btncancel = new System.Windows.Forms.Button();
 			this.panel1.SuspendLayout();
 			this.SuspendLayout();
@@ -176,23 +176,23 @@ namespace DALRERA
 			this.lbldays.Size = new System.Drawing.Size(352, 32);
 			this.lbldays.TextAlign = System.Drawing.ContentAlignment.MiddleCenter;
 			// 
-			// btn1
+			// btnpurchase
 			// 
-			this.btn1.Location = new System.Drawing.Point(20, 124);
-			this.btn1.Name = "btn1";
-			this.btn1.Size = new System.Drawing.Size(100, 28);
-			this.btn1.TabIndex = 0;
-			this.btn1.Text = "Purchase";
-			this.btn1.Click += new System.EventHandler(this.btn1_Click);
+			this.btnpurchase.Location = new System.Drawing.Point(20, 124);
+			this.btnpurchase.Name = "btnpurchase";
+			this.btnpurchase.Size = new System.Drawing.Size(100, 28);
+			this.btnpurchase.TabIndex = 0;
+			this.btnpurchase.Text = "Purchase";
+			this.btnpurchase.Click += new System.EventHandler(this.btnpurchase_Click);
 			// 
-			// btn3
+			// btnregapp
 			// 
-			this.btn3.Location = new System.Drawing.Point(130, 124);
-			this.btn3.Name = "btn3";
-			this.btn3.Size = new System.Drawing.Size(100, 28);
-			this.btn3.TabIndex = 1;
-			this.btn3.Text = "Register";
-			this.btn3.Click += new System.EventHandler(this.btnregapp_Click);
+			this.btnregapp.Location = new System.Drawing.Point(130, 124);
+			this.btnregapp.Name = "btnregapp";
+			this.btnregapp.Size = new System.Drawing.Size(100, 28);
+			this.btnregapp.TabIndex = 1;
+			this.btnregapp.Text = "Register";
+			this.btnregapp.Click += new System.EventHandler(this.btnregapp_Click);
 			// 
 			// btncancel
 			// 
@@ -206,7 +206,7 @@ namespace DALRERA
 			// frmtrial
 			// 
 			this.ClientSize = new System.Drawing.Size(360, 164);
-			this.Controls.AddRange(new System.Windows.Forms.Control[] { this.btncancel, this.btn3, this.btn1, this.panel1 });
+			this.Controls.AddRange(new System.Windows.Forms.Control[] { this.btncancel, this.btnregapp, this.btnpurchase, this.panel1 });
 			this.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog;
 			this.Name = "frmtrial";
 			this.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen;
@@ -231,7 +231,7 @@ namespace DALRERA
 		/// Win32_Processor instance appended as ID. With several processors the values run together
 		/// with no separator, and a null value adds nothing.
 		/// </summary>
-		private void btn1_Click(object sender, System.EventArgs e)
+		private void btnpurchase_Click(object sender, System.EventArgs e)
 		{
 			const string prod = "http://www.vendor.example/purchase.php";
 			string url = prod;

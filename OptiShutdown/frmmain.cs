@@ -455,7 +455,7 @@ namespace OptiShutdown
 
 		/// <summary>
 		/// Steps run in a fixed order: gather files, show the analysis, delete files, empty the
-		/// recycle bin, defragment, shut down. DisplayAnalasys returns true when the user cancels.
+		/// recycle bin, defragment, shut down. DisplayAnalysis returns true when the user cancels.
 		/// </summary>
 		public void Begin()
 		{
@@ -467,14 +467,14 @@ namespace OptiShutdown
 				OnFormThread(lsttasks.Refresh);
 				OnFormThread(System.Windows.Forms.Application.DoEvents);
 
-				if(! DisplayAnalasys())
+				if(! DisplayAnalysis())
 				{
 
 					success.WriteLine("----------File Deletion----------");
 					DeleteTargeted();
 
 					success.WriteLine("--------Empty Recycle Bin--------");
-					EmtyRecycleBin();
+					EmptyRecycleBin();
 
 					success.WriteLine("--------Defragment Drive --------");
 					OnFormThread(delegate { lblstat.Text = "Defragmenting hard drive (Step 6 of 7)"; });
@@ -746,7 +746,7 @@ namespace OptiShutdown
 			}
 		}
 
-		private void EmtyRecycleBin()
+		private void EmptyRecycleBin()
 		{
 			if(options.EmptyRecycleBin)
 			{
@@ -773,7 +773,7 @@ namespace OptiShutdown
 			LoadTargetFiles();
 		}
 
-		private bool DisplayAnalasys()
+		private bool DisplayAnalysis()
 		{
 			 OnFormThread(delegate { lblstat.Text = "Displaying pre-clean analysis (Step 2 of 7)"; });
 			frmtotals totals = new frmtotals(tempfiles,cookies,errors);

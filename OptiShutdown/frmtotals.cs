@@ -27,7 +27,7 @@ namespace OptiShutdown
 		private System.Windows.Forms.Label lbltemptotallabel;
 		private System.Windows.Forms.Label label1;
 		private System.Windows.Forms.Label label2;
-		private System.Windows.Forms.Label lblanalasystitle;
+		private System.Windows.Forms.Label lblanalysistitle;
 		private System.Windows.Forms.Label label3;
 		private System.Windows.Forms.Label label4;
 		private System.Windows.Forms.Label lbltemptotal;
@@ -99,10 +99,10 @@ namespace OptiShutdown
 
 			// TotalSize returns bytes, so dividing by 1024 * 1024 gives megabytes: 3,145,728 bytes
 			// gives 3.0.
-			double sizetempkb = TotalSize(tfs);
-			double sizetempmb = sizetempkb / (1024 * 1024);
-			double sizecookkb = TotalSize(cfs);
-			double sizecookmb = sizecookkb / (1024 * 1024);
+			double sizetempbytes = TotalSize(tfs);
+			double sizetempmb = sizetempbytes / (1024 * 1024);
+			double sizecookbytes = TotalSize(cfs);
+			double sizecookmb = sizecookbytes / (1024 * 1024);
 			double sizerecmb = rb.TotalFileSize / (1024 * 1024);
 			double ttldb = sizetempmb + sizecookmb + sizerecmb;
 
@@ -195,7 +195,7 @@ namespace OptiShutdown
 			this.lbltemptotallabel = new System.Windows.Forms.Label();
 			this.label1 = new System.Windows.Forms.Label();
 			this.label2 = new System.Windows.Forms.Label();
-			this.lblanalasystitle = new System.Windows.Forms.Label();
+			this.lblanalysistitle = new System.Windows.Forms.Label();
 			this.label3 = new System.Windows.Forms.Label();
 			this.label4 = new System.Windows.Forms.Label();
 			this.lbltemptotal = new System.Windows.Forms.Label();
@@ -248,17 +248,17 @@ namespace OptiShutdown
 			this.label2.Text = "Cookies";
 			this.label2.TextAlign = System.Drawing.ContentAlignment.MiddleRight;
 			// 
-			// lblanalasystitle
+			// lblanalysistitle
 			// 
-			this.lblanalasystitle.BackColor = System.Drawing.Color.FromArgb(((System.Byte)(24)), ((System.Byte)(71)), ((System.Byte)(144)));
-			this.lblanalasystitle.Dock = System.Windows.Forms.DockStyle.Top;
-			this.lblanalasystitle.Font = new System.Drawing.Font("Tahoma", 11.25F, System.Drawing.FontStyle.Bold | System.Drawing.FontStyle.Underline, System.Drawing.GraphicsUnit.Point, ((System.Byte)(0)));
-			this.lblanalasystitle.ForeColor = System.Drawing.SystemColors.ControlLightLight;
-			this.lblanalasystitle.Name = "lblanalasystitle";
-			this.lblanalasystitle.Size = new System.Drawing.Size(328, 24);
-			this.lblanalasystitle.TabIndex = 3;
-			this.lblanalasystitle.Text = "Cleanup Confirmation";
-			this.lblanalasystitle.TextAlign = System.Drawing.ContentAlignment.MiddleCenter;
+			this.lblanalysistitle.BackColor = System.Drawing.Color.FromArgb(((System.Byte)(24)), ((System.Byte)(71)), ((System.Byte)(144)));
+			this.lblanalysistitle.Dock = System.Windows.Forms.DockStyle.Top;
+			this.lblanalysistitle.Font = new System.Drawing.Font("Tahoma", 11.25F, System.Drawing.FontStyle.Bold | System.Drawing.FontStyle.Underline, System.Drawing.GraphicsUnit.Point, ((System.Byte)(0)));
+			this.lblanalysistitle.ForeColor = System.Drawing.SystemColors.ControlLightLight;
+			this.lblanalysistitle.Name = "lblanalysistitle";
+			this.lblanalysistitle.Size = new System.Drawing.Size(328, 24);
+			this.lblanalysistitle.TabIndex = 3;
+			this.lblanalysistitle.Text = "Cleanup Confirmation";
+			this.lblanalysistitle.TextAlign = System.Drawing.ContentAlignment.MiddleCenter;
 			// 
 			// label3
 			// 
@@ -448,7 +448,7 @@ namespace OptiShutdown
 																		  this.lbltemptotal,
 																		  this.label4,
 																		  this.label3,
-																		  this.lblanalasystitle,
+																		  this.lblanalysistitle,
 																		  this.label2,
 																		  this.label1,
 																		  this.lbltemptotallabel});

@@ -77,7 +77,7 @@ namespace MainTests
 					On<frmtrial>(f =>
 					{
 						Assert.Equal("15 Days left on trial evaluation", Find(f, "lbldays").Text);
-						Click(f, "btn3");
+						Click(f, "btnregapp");
 					}),
 					On<frmregister>(f => Click(f, "btnok")), // no key
 					closeMessage,
@@ -90,7 +90,7 @@ namespace MainTests
 					On<frmtrial>(f =>
 					{
 						Assert.False(f.AppWasRegistered);
-						Click(f, "btn1");
+						Click(f, "btnpurchase");
 						Until(() => t.Read("iexplore.log") != "");
 						Click(f, "btncancel");
 					}),
