@@ -12,7 +12,7 @@ using static MainTests.Ui;
 
 namespace MainTests
 {
-	/// <summary>The main program's jobs M1-M8, through frmmain and its forms as the program joins them.</summary>
+	/// <summary>The main program's jobs, through frmmain and its forms as the program joins them.</summary>
 	public class MainTests
 	{
 		private static readonly Step Continue = On<frmtrial>(f => Click(f, "btncancel"));
@@ -36,7 +36,7 @@ namespace MainTests
 		}
 
 		[Fact]
-		public void M1_WithoutSettingsItStartsTheSettingsProgramAndGoesOnWithItsFile()
+		public void WithoutSettingsItStartsTheSettingsProgramAndGoesOnWithItsFile()
 		{
 			using (TestFolder t = new TestFolder())
 			{
@@ -67,7 +67,7 @@ namespace MainTests
 		}
 
 		[Fact]
-		public void M2_TrialGateRefusesKeysOffersPurchaseAndGoesOnInTheTrial()
+		public void TrialGateRefusesKeysOffersPurchaseAndGoesOnInTheTrial()
 		{
 			using (TestFolder t = new TestFolder())
 			{
@@ -101,7 +101,7 @@ namespace MainTests
 		}
 
 		[Fact]
-		public void M2_AnExpiredTrialEndsTheRun()
+		public void AnExpiredTrialEndsTheRun()
 		{
 			using (TestFolder t = new TestFolder())
 			{
@@ -119,7 +119,7 @@ namespace MainTests
 		}
 
 		[Fact]
-		public void M3_NoOnThePromptEndsTheRun()
+		public void NoOnThePromptEndsTheRun()
 		{
 			using (TestFolder t = new TestFolder())
 			{
@@ -130,7 +130,7 @@ namespace MainTests
 		}
 
 		[Fact]
-		public void M4_CleanupDeletesWhatIsNotProtectedEmptiesTheBinDefragmentsAndShutsDown()
+		public void CleanupDeletesWhatIsNotProtectedEmptiesTheBinDefragmentsAndShutsDown()
 		{
 			using (TestFolder t = new TestFolder())
 			{
@@ -180,7 +180,7 @@ namespace MainTests
 		}
 
 		[Fact]
-		public void M5_QuitOnTheAnalysisDeletesNothingAndDoesNotShutDown()
+		public void QuitOnTheAnalysisDeletesNothingAndDoesNotShutDown()
 		{
 			using (TestFolder t = new TestFolder())
 			{
@@ -195,7 +195,7 @@ namespace MainTests
 		}
 
 		[Fact]
-		public void M6_ADisabledProgramGoesStraightToShutdown()
+		public void ADisabledProgramGoesStraightToShutdown()
 		{
 			using (TestFolder t = new TestFolder())
 			{
@@ -209,7 +209,7 @@ namespace MainTests
 		}
 
 		[Fact]
-		public void M7_QuitOnTheMainWindowStopsTheDefragmenterAndTheWorker()
+		public void QuitOnTheMainWindowStopsTheDefragmenterAndTheWorker()
 		{
 			using (TestFolder t = new TestFolder())
 			{
@@ -237,7 +237,7 @@ namespace MainTests
 		}
 
 		[Fact]
-		public void M8_ItDoesNotStartWhileAnotherCopyOrTheSettingsProgramRuns()
+		public void ItDoesNotStartWhileAnotherCopyOrTheSettingsProgramRuns()
 		{
 			using (TestFolder t = new TestFolder())
 			{

@@ -1,4 +1,4 @@
-''' <summary>The settings dialog's job D1, through SettingsDialog as the README's example opens it.</summary>
+''' <summary>The settings dialog's job, through SettingsDialog as the README's example opens it.</summary>
 Public Class DialogTests
 
     Private Shared Sub Choose(ByVal f As Form, ByVal list As String, ByVal item As String)
@@ -6,7 +6,7 @@ Public Class DialogTests
         Click(f, "btnok")
     End Sub
 
-    <Fact> Public Sub D1_SettingsDialogShowsAndSavesTheSettings()
+    <Fact> Public Sub SettingsDialogShowsAndSavesTheSettings()
         Using t As New TestFolder
             Dim wintemp As String = Path.GetDirectoryName(t.Make("WINDOWS/Temp/a.tmp"))
             t.Cookie("Documents and Settings/me/Cookies/me@google[1].txt", "google.com/")

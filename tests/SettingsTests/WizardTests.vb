@@ -1,4 +1,4 @@
-''' <summary>The settings program's jobs S1-S7, through its own classes.</summary>
+''' <summary>The settings program's jobs, through its own classes.</summary>
 Public Class WizardTests
 
     ''' <summary>Runs the wizard as SettingsApp.FormLoad does, but on this thread.</summary>
@@ -23,7 +23,7 @@ Public Class WizardTests
         Return Find(f, "lblopts").Text
     End Function
 
-    <Fact> Public Sub S1_DefaultProfileSavesTheDefaults()
+    <Fact> Public Sub DefaultProfileSavesTheDefaults()
         Using t As New TestFolder
             Saved(Sub(s)
                       s.UseDefaults = False
@@ -47,7 +47,7 @@ Public Class WizardTests
         End Using
     End Sub
 
-    <Fact> Public Sub S2_CustomProfileSavesTheChoicesAndProtectedLists()
+    <Fact> Public Sub CustomProfileSavesTheChoicesAndProtectedLists()
         Using t As New TestFolder
             Dim wintemp As String = Path.GetDirectoryName(t.Make("WINDOWS/Temp/a.tmp"))
             t.Make("Documents and Settings/bob/Local Settings/Temp/b.tmp")
@@ -97,7 +97,7 @@ Public Class WizardTests
         End Using
     End Sub
 
-    <Fact> Public Sub S3_BackKeepsTheChoicesAndCancelSavesTheSettingsAsLoaded()
+    <Fact> Public Sub BackKeepsTheChoicesAndCancelSavesTheSettingsAsLoaded()
         Using t As New TestFolder
             Saved(Sub(s) s.Defragment = False)
             RunWizard(Sub(f)
@@ -152,7 +152,7 @@ Public Class WizardTests
         Next
     End Sub
 
-    <Fact> Public Sub S4_ProtectedTempFolders()
+    <Fact> Public Sub ProtectedTempFolders()
         Using t As New TestFolder
             Dim wintemp As String = Path.GetDirectoryName(t.Make("WINDOWS/Temp/sub/temp/a.tmp"))
             wintemp = Path.GetDirectoryName(Path.GetDirectoryName(wintemp))
@@ -180,7 +180,7 @@ Public Class WizardTests
         End Using
     End Sub
 
-    <Fact> Public Sub S5_ProtectedCookies()
+    <Fact> Public Sub ProtectedCookies()
         Using t As New TestFolder
             t.Cookie("Documents and Settings/bob/Cookies/bob@google[1].txt", "google.com/")
             t.Cookie("Documents and Settings/bob/Cookies/bob@google[2].txt", "google.com/search/")
@@ -205,7 +205,7 @@ Public Class WizardTests
         End Using
     End Sub
 
-    <Fact> Public Sub S6_ASecondCopyClosesAtOnce()
+    <Fact> Public Sub ASecondCopyClosesAtOnce()
         Using t As New TestFolder
             ' As the start command does: the runtime under the program's name names the process.
             Dim launcher As String = Path.Combine(t.Root, "OptiShutdown Settings")
@@ -226,7 +226,7 @@ Public Class WizardTests
         End Using
     End Sub
 
-    <Fact> Public Sub S7_AFileThatDoesNotDeserializeIsReplacedByDefaults()
+    <Fact> Public Sub AFileThatDoesNotDeserializeIsReplacedByDefaults()
         For Each bad As String In New String() {"", "not xml"}
             Using t As New TestFolder
                 Dim path As String = TestFolder.SettingsFile
